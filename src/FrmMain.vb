@@ -33,7 +33,7 @@ Partial Public Class FrmMain
    
     '窗体卸载事件
     Private Sub FrmMain_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        Dim B As Boolean = ModHotk.UnRegisterHotKey(Me.Handle, 0) '取消注册热键
+        Dim B As Boolean = ModHotk.UnRegisterHotKey(Me.Handle, 1) '取消注册热键
     End Sub
     Private Sub FrmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Registers F7 with no modifier keys. Another program holding F7 makes this fail, and the

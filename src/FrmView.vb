@@ -1,0 +1,3 @@
+Public Class FrmView
+
+End Class
