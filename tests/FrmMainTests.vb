@@ -159,4 +159,90 @@ Public Class FrmMainTests
         Assert.Equal("请先输入所要翻译的内容...", CloseMsgBox())
         Assert.True(Run(Function() f.Button1.Enabled))
     End Sub
+
+    Private Const Site As String = "http://translate.google.cn/"
+
+    ' 启动并等网页载入 (DocumentCompleted 设 xTrue)
+    Private Function Loaded() As Boolean
+        Start()
+        Return WaitFor(Function() CBool(Field(f, "xTrue")))
+    End Function
+
+    Private Sub Translate(ByVal sl As String, ByVal tl As String, ByVal text As String)
+        Run(Sub()
+                f.Com1.Text = sl
+                f.Com2.Text = tl
+                f.txt1.Text = text
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StartLoadsTranslationPage()
+        Assert.True(Loaded())
+        Assert.Equal(Site, Run(Function() f.WebBrowser1.Document.Url.ToString()))
+    End Sub
+
+    <Fact>
+    Public Sub TranslateButtonShowsResult()
+        Assert.True(Loaded())
+        Translate("英语", "西班牙语", "Hello world")
+        Run(Sub() f.Button1.PerformClick())
+        Assert.Equal("Hola Mundo", Run(Function() f.txt2.Text))
+        Translate("英语", "西班牙语", "Hello world" & vbCrLf & "Good morning")
+        Run(Sub() f.Button1.PerformClick())
+        Assert.Equal("Hola Mundial" & vbCrLf & "Buenos días", Run(Function() f.txt2.Text))
+    End Sub
+
+    <Fact>
+    Public Sub EnterTranslatesLikeButton()
+        Assert.True(Loaded())
+        Translate("英语", "西班牙语", "Hello world")
+        Raise(f.txt1, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Assert.Equal("Hola Mundo", Run(Function() f.txt2.Text))
+    End Sub
+
+    <Fact>
+    Public Sub MissingPairTriesThreeTimesThenReloads()
+        Assert.True(Loaded())
+        Dim tries As New List(Of String)
+        Run(Sub() AddHandler f.ToolStripStatusLabel5.TextChanged, Sub() tries.Add(f.ToolStripStatusLabel5.Text))
+        Translate("检测语言", "中文(简体)", "Hello")
+        Post(Sub() f.Button1.PerformClick())
+        Assert.Equal("此次翻译失败,请重按[翻译]按钮继续...", CloseMsgBox())
+        Assert.Equal({"1", "2", "3", ""}, tries)
+        Assert.Equal("", Run(Function() f.WebBrowser1.Document.All("text").GetAttribute("value")))
+        Assert.True(Run(Function() f.Button1.Enabled))
+    End Sub
+
+    <Fact>
+    Public Sub SiteDownWarnsAndReloads()
+        SiteDown()
+        Try
+            Assert.False(Loaded())
+            Run(Sub() f.txt1.Text = "Hello")
+            Post(Sub() f.Button1.PerformClick())
+            Assert.Equal("软件当前未能连接到因特网,请确认...", CloseMsgBox())
+            Assert.True(WaitFor(Function() f.ToolStripStatusLabel6.Text = "1"))
+        Finally
+            SiteUp()
+        End Try
+        Assert.True(WaitFor(Function() CBool(Field(f, "xTrue"))))
+        Assert.True(WaitFor(Function() Not f.Timer1.Enabled))
+    End Sub
+
+    <Fact>
+    Public Sub WebVersionOpensPageOnce()
+        Start()
+        Run(Sub() f.Button2.PerformClick())
+        Dim view As FrmView = Run(Function() Application.OpenForms.OfType(Of FrmView)().First())
+        Try
+            Assert.True(WaitFor(Function() view.Visible AndAlso view.WebBrowser1.Document IsNot Nothing))
+            Assert.Equal(Site, Run(Function() view.WebBrowser1.Document.Url.ToString()))
+            Dim page As HtmlDocument = Run(Function() view.WebBrowser1.Document)
+            Run(Sub() f.Button2.PerformClick())
+            Assert.Same(page, Run(Function() view.WebBrowser1.Document))
+        Finally
+            Run(Sub() view.Close())
+        End Try
+    End Sub
 End Class

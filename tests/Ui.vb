@@ -21,6 +21,25 @@ Module Ui
         End If
     End Sub
 
+    Private Server As Process
+
+    ' 停止翻译网站替身 (由 test.sh 或 SiteUp 启动)
+    Sub SiteDown()
+        If Server Is Nothing Then Server = Process.GetProcessById(CInt(Environment.GetEnvironmentVariable("TRANSLATE_PID")))
+        Server.Kill()
+        Server.WaitForExit()
+    End Sub
+
+    ' 在 http_proxy 的端口上重新启动它, 测试结束时停止
+    Sub SiteUp()
+        Dim p As New ProcessStartInfo("mono", """" & Environment.GetEnvironmentVariable("TRANSLATE_EXE") & """ " & New Uri(Environment.GetEnvironmentVariable("http_proxy")).Port)
+        p.UseShellExecute = False
+        p.RedirectStandardOutput = True
+        Server = Process.Start(p)
+        Server.StandardOutput.ReadLine()
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Server.Kill()
+    End Sub
+
     Function Child(ByVal mode As String) As Process
         Dim p As New ProcessStartInfo("mono", """" & Assembly.GetExecutingAssembly().Location & """ " & mode)
         p.UseShellExecute = False
