@@ -16,10 +16,7 @@ Public Class FrmMainTests
     End Sub
 
     Private Function Key(ByVal k As String) As String
-        Dim p As New ProcessStartInfo("xdotool", k)
-        p.UseShellExecute = False
-        p.RedirectStandardOutput = True
-        Return Process.Start(p).StandardOutput.ReadToEnd()
+        Return Launch("xdotool", k).StandardOutput.ReadToEnd()
     End Function
 
     ' 屏幕上是否显示着主窗口 (由 X 判断, 等待至多 10 秒)

@@ -32,16 +32,18 @@ Module Ui
 
     ' 在 http_proxy 的端口上重新启动它, 测试结束时停止
     Sub SiteUp()
-        Dim p As New ProcessStartInfo("mono", """" & Environment.GetEnvironmentVariable("TRANSLATE_EXE") & """ " & New Uri(Environment.GetEnvironmentVariable("http_proxy")).Port)
-        p.UseShellExecute = False
-        p.RedirectStandardOutput = True
-        Server = Process.Start(p)
+        Server = Launch("mono", """" & Environment.GetEnvironmentVariable("TRANSLATE_EXE") & """ " & New Uri(Environment.GetEnvironmentVariable("http_proxy")).Port)
         Server.StandardOutput.ReadLine()
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Server.Kill()
     End Sub
 
     Function Child(ByVal mode As String) As Process
-        Dim p As New ProcessStartInfo("mono", """" & Assembly.GetExecutingAssembly().Location & """ " & mode)
+        Return Launch("mono", """" & Assembly.GetExecutingAssembly().Location & """ " & mode)
+    End Function
+
+    ' 启动一个进程, 读取其输出
+    Function Launch(ByVal file As String, ByVal args As String) As Process
+        Dim p As New ProcessStartInfo(file, args)
         p.UseShellExecute = False
         p.RedirectStandardOutput = True
         Return Process.Start(p)

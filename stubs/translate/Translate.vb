@@ -18,6 +18,9 @@ Module Translate
         {"en", "eng"}, {"es", "spa"}, {"ca", "cat"}, {"fr", "fra"}, {"pt", "por"}, {"it", "ita"},
         {"gl", "glg"}, {"eu", "eus"}, {"de", "deu"}, {"nl", "nld"}, {"da", "dan"}, {"sv", "swe"}}
 
+    ' 已安装的 apertium 语言对, 启动时读一次
+    ReadOnly Pairs As String() = Run("-l", "").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(m) m.Trim()).ToArray()
+
     Sub Main(ByVal args() As String)
         Dim listener As New HttpListener()
         listener.Prefixes.Add("http://*:" & args(0) & "/")
@@ -39,9 +42,8 @@ Module Translate
     Function Apertium(ByVal sl As String, ByVal tl As String, ByVal text As String) As String
         If sl Is Nothing OrElse tl Is Nothing OrElse Not Codes.ContainsKey(sl) OrElse Not Codes.ContainsKey(tl) Then Return ""
         Dim pair As String = Codes(sl) & "-" & Codes(tl)
-        If Not Run("-l", "").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(m) m.Trim()).Contains(pair) Then Return ""
-        Dim lines() As String = text.Replace(vbCr, "").Split({vbLf}, StringSplitOptions.None)
-        Dim output() As String = Run(pair, String.Join(vbLf, lines) & vbLf).Replace(vbCr, "").TrimEnd(vbLf(0)).Split({vbLf}, StringSplitOptions.None)
+        If Not Pairs.Contains(pair) Then Return ""
+        Dim output() As String = Run(pair, text.Replace(vbCr, "") & vbLf).Replace(vbCr, "").TrimEnd(vbLf(0)).Split({vbLf}, StringSplitOptions.None)
         Return String.Join("<br>", output)
     End Function
 
