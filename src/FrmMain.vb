@@ -593,13 +593,13 @@ ContinueF: '跳到此面可以重复
         On Error Resume Next
         Dim TimeDiff1, TimeDiff2 As Object
         TimeDiff1 = Sec
-        ' Times are seconds since midnight, read from the clock on each pass.
-        TimeDiff2 = (Now.TimeOfDay.TotalSeconds).ToString
-        While (Now.TimeOfDay.TotalSeconds).ToString < TimeDiff2 + TimeDiff1
+        ' Times are seconds on the Stopwatch counter, read on each pass; it does not wrap at midnight.
+        TimeDiff2 = (Stopwatch.GetTimestamp / Stopwatch.Frequency).ToString
+        While (Stopwatch.GetTimestamp / Stopwatch.Frequency).ToString < TimeDiff2 + TimeDiff1
             My.Application.DoEvents()
         End While
         Dim TimeArr As Object
-        TimeArr = (Now.TimeOfDay.TotalSeconds).ToString
+        TimeArr = (Stopwatch.GetTimestamp / Stopwatch.Frequency).ToString
         Dim TimePass
         TimePass = TimeArr - TimeDiff2
         Return ""

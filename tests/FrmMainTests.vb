@@ -190,6 +190,15 @@ Public Class FrmMainTests
         Assert.Equal("Hola Mundial" & vbCrLf & "Buenos días", Run(Function() f.txt2.Text))
     End Sub
 
+    ' 午夜前提交: 等待内容返回的一秒跨过零点也照常结束
+    <Fact>
+    Public Sub WaitForResultEndsAcrossMidnight()
+        Dim p As Process = Launch("faketime", "23:59:57 mono """ & GetType(Ui).Assembly.Location & """ wait")
+        Dim ended As Boolean = p.WaitForExit(30000)
+        If Not ended Then Launch("pkill", "-P " & p.Id).WaitForExit()
+        Assert.True(ended)
+    End Sub
+
     <Fact>
     Public Sub EnterTranslatesLikeButton()
         Assert.True(Loaded())

@@ -5,11 +5,16 @@ Imports System.Threading
 Module Ui
     Private Host As Control
 
-    ' 子进程: "hold" 作为另一个程序占用 F7, "quit" 启动主窗体并点 退出
+    ' 子进程: "hold" 作为另一个程序占用 F7, "wait" 一秒一秒地等到过了零点, "quit" 启动主窗体并点 退出
     Sub Main(ByVal args() As String)
         If args(0) = "hold" Then
             Console.WriteLine(ModHotk.RegisterHotKey(IntPtr.Zero, 1, 0, Keys.F7))
             Thread.Sleep(20000)
+        ElseIf args(0) = "wait" Then
+            Dim f As New FrmMain
+            Do
+                f.WaitXsec(1)
+            Loop While Now.Hour = 23
         Else
             Dim f As New FrmMain
             AddHandler f.Shown, Sub()
