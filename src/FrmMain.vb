@@ -1,7 +1,7 @@
 Partial Public Class FrmMain
     Inherits System.Windows.Forms.Form
 
-    Dim xTrue As Boolean = False '默认文本框内容
+    Dim xLoaded As Boolean = False '网页已载入
     Dim xUrl As String = "http://translate.google.cn/" '翻译网址
     Dim Counter As Integer = 0
     Dim S1 As String = "注：1.窗口快捷键F7;  2.翻译内核是建立在谷歌引擎之上,故需连接网络.          "
@@ -176,7 +176,7 @@ Partial Public Class FrmMain
         Com2.Items.Add("印尼语")
         Com2.Items.Add("越南语")
         Com2.Text = "中文(简体)"
-        ' The translation page starts loading here, and DocumentCompleted sets xTrue once it is
+        ' The translation page starts loading here, and DocumentCompleted sets xLoaded once it is
         ' ready.
         WebBrowser1.Navigate(xUrl) '加载网页
         txt1.Focus()
@@ -310,9 +310,9 @@ Partial Public Class FrmMain
             txt1.Focus() '给焦点
             Exit Sub
         End If
-        ' xTrue is set only once the top-level page has finished loading. Until then, Timer1
+        ' xLoaded is set only once the top-level page has finished loading. Until then, Timer1
         ' reloads the page instead of submitting to it.
-        If xTrue = False Then
+        If xLoaded = False Then
             Timer1.Enabled = True '开始下载
             MsgBox("软件当前未能连接到因特网,请确认...", MsgBoxStyle.Exclamation, "错误提示")
             Button1.Focus() '失去焦点
@@ -388,10 +388,10 @@ ContinueF: '跳到此面可以重复
     Private Sub WebBrowser1_DocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
         '当加载完后执行
         If e.Url = WebBrowser1.Document.Url Then
-            xTrue = True  '已下载
+            xLoaded = True  '已下载
             txt1.Focus() '填完自动获得焦点
         Else
-            xTrue = False  '正在下载
+            xLoaded = False  '正在下载
             Button1.Focus() '失去焦点
         End If
 
@@ -404,10 +404,10 @@ ContinueF: '跳到此面可以重复
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' Ticks 1 and 2 reload the page, and tick 3 stops the timer. With the 1500 ms interval
-        ' that gives about 4.5 s of retries, ending sooner once xTrue turns true.
+        ' that gives about 4.5 s of retries, ending sooner once xLoaded turns true.
         i += 1
         ToolStripStatusLabel6.Text = i
-        If xTrue Or i > 2 Then '超过3次停止
+        If xLoaded Or i > 2 Then '超过3次停止
             Timer1.Enabled = False
             i = 0
             ToolStripStatusLabel6.Text = ""

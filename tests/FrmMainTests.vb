@@ -159,10 +159,10 @@ Public Class FrmMainTests
 
     Private Const Site As String = "http://translate.google.cn/"
 
-    ' 启动并等网页载入 (DocumentCompleted 设 xTrue)
+    ' 启动并等网页载入 (DocumentCompleted 设 xLoaded)
     Private Function Loaded() As Boolean
         Start()
-        Return WaitFor(Function() CBool(Field(f, "xTrue")))
+        Return WaitFor(Function() CBool(Field(f, "xLoaded")))
     End Function
 
     Private Sub Translate(ByVal sl As String, ByVal tl As String, ByVal text As String)
@@ -232,7 +232,7 @@ Public Class FrmMainTests
         Finally
             SiteUp()
         End Try
-        Assert.True(WaitFor(Function() CBool(Field(f, "xTrue"))))
+        Assert.True(WaitFor(Function() CBool(Field(f, "xLoaded"))))
         Assert.True(WaitFor(Function() Not f.Timer1.Enabled))
     End Sub
 
