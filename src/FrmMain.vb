@@ -4,8 +4,8 @@ Partial Public Class FrmMain
     Dim xLoaded As Boolean = False '网页已载入
     Dim xUrl As String = "http://translate.google.cn/" '翻译网址
     Dim Counter As Integer = 0
-    Dim S1 As String = "注：1.窗口快捷键F7;  2.翻译内核是建立在谷歌引擎之上,故需连接网络.          "
-    Dim i, j As Integer
+    Dim Notice As String = "注：1.窗口快捷键F7;  2.翻译内核是建立在谷歌引擎之上,故需连接网络.          "
+    Dim Reloads, Passes As Integer
 #Region "热键F7"
 
     Const SW_SHOWNORMAL = 1
@@ -405,11 +405,11 @@ ContinueF: '跳到此面可以重复
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' Ticks 1 and 2 reload the page, and tick 3 stops the timer. With the 1500 ms interval
         ' that gives about 4.5 s of retries, ending sooner once xLoaded turns true.
-        i += 1
-        ToolStripStatusLabel6.Text = i
-        If xLoaded Or i > 2 Then '超过3次停止
+        Reloads += 1
+        ToolStripStatusLabel6.Text = Reloads
+        If xLoaded Or Reloads > 2 Then '超过3次停止
             Timer1.Enabled = False
-            i = 0
+            Reloads = 0
             ToolStripStatusLabel6.Text = ""
         Else
             WebBrowser1.Navigate(xUrl)
@@ -421,22 +421,22 @@ ContinueF: '跳到此面可以重复
 
 
         Try
-            ' Typewriter effect on Label3: one character of S1 per tick. After two passes the full
+            ' Typewriter effect on Label3: one character of Notice per tick. After two passes the full
             ' text is shown and the timer stops.
-            If Counter = (S1.Length - 1) Then
+            If Counter = (Notice.Length - 1) Then
                 Label3.Text = ""
                 Counter = 0
-                j = j + 1
+                Passes = Passes + 1
 
             End If
 
-            Label3.Text &= S1(Counter)
+            Label3.Text &= Notice(Counter)
             Counter = Counter + 1
 
 
-            If j >= 2 Then
+            If Passes >= 2 Then
                 Timer2.Enabled = False
-                Label3.Text = S1
+                Label3.Text = Notice
             End If
 
 

@@ -43,7 +43,7 @@ Public Class FrmMainTests
         Assert.Equal("检测语言", Run(Function() f.Com1.Text))
         Assert.Equal("中文(简体)", Run(Function() f.Com2.Text))
         Assert.True(WaitFor(Function() Not f.Timer2.Enabled, 20))
-        Assert.Equal(Field(f, "S1"), Run(Function() f.Label3.Text))
+        Assert.Equal(Field(f, "Notice"), Run(Function() f.Label3.Text))
     End Sub
 
     <Fact>
