@@ -33,7 +33,7 @@ Partial Public Class FrmMain
    
     '窗体卸载事件
     Private Sub FrmMain_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        Dim B As Boolean = ModHotk.UnRegisterHotKey(Me.Handle, 1) '取消注册热键
+        ModHotk.UnRegisterHotKey(Me.Handle, 1) '取消注册热键
     End Sub
     Private Sub FrmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Registers F7 with no modifier keys. Another program holding F7 makes this fail, and the
@@ -204,13 +204,9 @@ Partial Public Class FrmMain
         If e.Button = Windows.Forms.MouseButtons.Left Then
             Me.Show()
             If Not Me.WindowState = FormWindowState.Normal Then Me.WindowState = FormWindowState.Normal
-            Dim r As New IntPtr
-            r = Me.Handle
-            Dim temp As Integer
-            temp = r.ToInt32() '得到窗体句柄
             ' SetForegroundWindow takes the handle as Integer here, so the IntPtr is narrowed with
             ' ToInt32.
-            SetForegroundWindow(temp) '设置窗体为激活
+            SetForegroundWindow(Me.Handle.ToInt32()) '设置窗体为激活
         Else
             If e.Button = Windows.Forms.MouseButtons.Right Then
                 NotifyIcon1.ContextMenuStrip.Show()
@@ -246,8 +242,8 @@ Partial Public Class FrmMain
     End Sub
 
     Private Sub txt1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txt1.KeyPress
-        ' ChrW("13") converts the string to 13, the Enter key's character.
-        If e.KeyChar = ChrW("13") Then
+        ' ControlChars.Cr is the Enter key's character.
+        If e.KeyChar = ControlChars.Cr Then
             Button1_Click(My.Forms, e) '执行点击操作
             ' Enter has already been added to the multiline box. The queued Backspace removes that
             ' new line after the translation call returns.
@@ -591,17 +587,12 @@ ContinueF: '跳到此面可以重复
     End Function
     Function WaitXsec(ByVal Sec As Single)
         On Error Resume Next
-        Dim TimeDiff1, TimeDiff2 As Object
-        TimeDiff1 = Sec
+        Dim TimeStart As Double
         ' Times are seconds on the Stopwatch counter, read on each pass; it does not wrap at midnight.
-        TimeDiff2 = (Stopwatch.GetTimestamp / Stopwatch.Frequency).ToString
-        While (Stopwatch.GetTimestamp / Stopwatch.Frequency).ToString < TimeDiff2 + TimeDiff1
+        TimeStart = Stopwatch.GetTimestamp / Stopwatch.Frequency
+        While Stopwatch.GetTimestamp / Stopwatch.Frequency < TimeStart + Sec
             My.Application.DoEvents()
         End While
-        Dim TimeArr As Object
-        TimeArr = (Stopwatch.GetTimestamp / Stopwatch.Frequency).ToString
-        Dim TimePass
-        TimePass = TimeArr - TimeDiff2
         Return ""
     End Function
     Private Sub txt1_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles txt1.DragEnter
