@@ -111,7 +111,7 @@ Public Class FrmMainTests
 
     <Fact>
     Public Sub TrayExitEndsProgram()
-        ' 退出码不论: Mono 结束时的终结器偶尔报 SocketException 并以 255 退出
+        ' 退出码不论: Mono 结束时的终结器经浏览器替身调 Shutdown, 报 BadImageFormatException 并以 255 退出
         Dim p As Process = Child("quit")
         Assert.True(p.WaitForExit(20000))
         Assert.Equal("退出", p.StandardOutput.ReadToEnd().Trim())
